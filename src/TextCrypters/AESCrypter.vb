@@ -1,0 +1,48 @@
+Imports System.Security.Cryptography
+Imports System.Text
+Namespace TextCrypters
+Public Class AESCrypter
+
+    Public Shared pass As String = "CHANGE_ME_PASSPHRASE"
+
+    Public Shared Function AES_Encrypt(ByVal input As String) As String
+        Dim aes As New RijndaelManaged
+        Dim md5 As New MD5CryptoServiceProvider
+        Dim encrypted As String = ""
+        Try
+            Dim hash(31) As Byte
+            Dim temp As Byte() = md5.ComputeHash(ASCIIEncoding.ASCII.GetBytes(pass))
+            System.Array.Copy(temp, 0, hash, 0, 16)
+            System.Array.Copy(temp, 0, hash, 15, 16)
+            aes.Key = hash
+            aes.Mode = CipherMode.ECB
+            Dim DESEncrypter As ICryptoTransform = aes.CreateEncryptor
+            Dim Buffer As Byte() = ASCIIEncoding.ASCII.GetBytes(input)
+            encrypted = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            Return encrypted
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+    Public Shared Function AES_Decrypt(ByVal input As String) As String
+        Dim aes As New RijndaelManaged
+        Dim md5 As New MD5CryptoServiceProvider
+        Dim decrypted As String = ""
+        Try
+            Dim hash(31) As Byte
+            Dim temp As Byte() = md5.ComputeHash(ASCIIEncoding.ASCII.GetBytes(pass))
+            System.Array.Copy(temp, 0, hash, 0, 16)
+            System.Array.Copy(temp, 0, hash, 15, 16)
+            aes.Key = hash
+            aes.Mode = CipherMode.ECB
+            Dim DESDecrypter As ICryptoTransform = aes.CreateDecryptor
+            Dim Buffer As Byte() = System.Convert.FromBase64String(input)
+            decrypted = ASCIIEncoding.ASCII.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            Return decrypted
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+End Class
+End Namespace
