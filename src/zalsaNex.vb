@@ -43,7 +43,7 @@ Public Class zalsaNex
     Shared Sub Main()
         ' UserInteractive is False when the service control manager starts the process, so that
         ' case runs the service.
-        If Environment.UserInteractive Then
+        If Environment.UserInteractive OrElse (Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not Environment.GetCommandLineArgs()(0).EndsWith("mono-service.exe")) Then
 
             Dim args() As String = Environment.GetCommandLineArgs
             Dim thisProc As String = System.IO.Path.GetFileName(System.Reflection.Assembly.GetExecutingAssembly().Location)
