@@ -20,7 +20,7 @@ Public Class IniFile
     ' a missing file, section or key gives the default
     Public Function LoadString(ByVal sSection As String, ByVal sKey As String, ByVal sDefault As String) As String
         Dim lines As List(Of String) = readLines()
-        Dim iKey As Integer = findKey(lines, sSection, sKey)
+        Dim iKey As Integer = findKey(lines, findSection(lines, sSection), sKey)
         If iKey < 0 Then Return sDefault
         Return lines(iKey).Substring(lines(iKey).IndexOf("=") + 1).Trim
     End Function
@@ -29,8 +29,8 @@ Public Class IniFile
     Public Sub SaveString(ByVal sSection As String, ByVal sKey As String, ByVal sValue As String)
         Dim lines As List(Of String) = readLines()
         Dim sLine As String = sKey & "=" & sValue
-        Dim iKey As Integer = findKey(lines, sSection, sKey)
         Dim iSection As Integer = findSection(lines, sSection)
+        Dim iKey As Integer = findKey(lines, iSection, sKey)
         If iKey >= 0 Then
             lines(iKey) = sLine
         ElseIf iSection < 0 Then
@@ -61,10 +61,10 @@ Public Class IniFile
         Return lines.FindIndex(Function(l) isSection(l) AndAlso String.Equals(l.Trim.Trim("["c, "]"c).Trim, sSection, StringComparison.OrdinalIgnoreCase))
     End Function
 
-    Private Shared Function findKey(ByVal lines As List(Of String), ByVal sSection As String, ByVal sKey As String) As Integer
-        Dim iLine As Integer = findSection(lines, sSection)
-        If iLine < 0 Then Return -1
-        For iLine = iLine + 1 To lines.Count - 1
+    ' the key's line within the section that starts at iSection, or -1
+    Private Shared Function findKey(ByVal lines As List(Of String), ByVal iSection As Integer, ByVal sKey As String) As Integer
+        If iSection < 0 Then Return -1
+        For iLine As Integer = iSection + 1 To lines.Count - 1
             If isSection(lines(iLine)) Then Return -1
             Dim iEquals As Integer = lines(iLine).IndexOf("=")
             If iEquals > 0 AndAlso String.Equals(lines(iLine).Substring(0, iEquals).Trim, sKey, StringComparison.OrdinalIgnoreCase) Then Return iLine
