@@ -57,7 +57,7 @@ Namespace Global.System.ServiceProcess
         End Sub
 
         Public Sub Start()
-            Dim sProgram As String = File.ReadAllText(Path.Combine(Folder, _ServiceName & ".service"))
+            Dim sProgram As String = File.ReadAllText(ServiceFile(_ServiceName))
             File.Delete(LockFile)
             run("mono-service", String.Format("-l:{0} -d:{1} {2}", LockFile, Path.GetDirectoryName(sProgram), sProgram))
         End Sub
@@ -72,6 +72,11 @@ Namespace Global.System.ServiceProcess
                 Threading.Thread.Sleep(200)
             End While
         End Sub
+
+        ' the file that registers a service, holding the full path of its program
+        Friend Shared Function ServiceFile(ByVal sName As String) As String
+            Return Path.Combine(Folder, sName & ".service")
+        End Function
 
         Private ReadOnly Property LockFile As String
             Get
@@ -96,7 +101,7 @@ Namespace Global.System.Configuration.Install
                 If attr Is Nothing OrElse Not attr.RunInstaller Then Continue For
                 For Each inst As Installer In CType(Activator.CreateInstance(t), Installer).Installers
                     If Not TypeOf inst Is ServiceProcess.ServiceInstaller Then Continue For
-                    Dim sFile As String = Path.Combine(ServiceProcess.ServiceController.Folder, CType(inst, ServiceProcess.ServiceInstaller).ServiceName & ".service")
+                    Dim sFile As String = ServiceProcess.ServiceController.ServiceFile(CType(inst, ServiceProcess.ServiceInstaller).ServiceName)
                     If args(0) = "/u" Then
                         File.Delete(sFile)
                     Else
