@@ -35,12 +35,15 @@ Namespace Global.System.ServiceProcess
             Return GetServices()
         End Function
 
-        ' Running while the process that mono-service wrote into the lock file lives
+        ' Running while the process that mono-service wrote into the lock file lives and catches
+        ' SIGTERM (bit 15 of SigCgt), which mono-service sets up once OnStart has returned: as the
+        ' real manager, it reports Running only then.
         Public ReadOnly Property Status As ServiceControllerStatus
             Get
                 Dim iPid As Integer
-                If File.Exists(LockFile) AndAlso Integer.TryParse(File.ReadAllText(LockFile).Trim, iPid) AndAlso Directory.Exists("/proc/" & iPid) Then
-                    Return ServiceControllerStatus.Running
+                If File.Exists(LockFile) AndAlso Integer.TryParse(File.ReadAllText(LockFile).Trim, iPid) AndAlso File.Exists("/proc/" & iPid & "/status") Then
+                    Dim sCaught As String = File.ReadAllLines("/proc/" & iPid & "/status").First(Function(l) l.StartsWith("SigCgt:")).Substring(7).Trim
+                    If (Convert.ToUInt64(sCaught, 16) And &H4000UL) <> 0 Then Return ServiceControllerStatus.Running
                 End If
                 Return ServiceControllerStatus.Stopped
             End Get
