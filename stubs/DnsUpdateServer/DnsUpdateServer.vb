@@ -65,7 +65,7 @@ Module DnsUpdateServer
     Private Sub answer(ByVal stream As Stream, ByVal sStatus As String, ByVal sBody As String, Optional ByVal sHeader As String = "")
         Dim body() As Byte = Encoding.UTF8.GetBytes(sBody)
         Dim head() As Byte = Encoding.ASCII.GetBytes("HTTP/1.1 " & sStatus & vbCrLf & sHeader & "Content-Type: text/plain" & vbCrLf & _
-                                                     "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                                                     "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & "Proxy-Connection: close" & vbCrLf & vbCrLf)
         stream.Write(head, 0, head.Length)
         stream.Write(body, 0, body.Length)
     End Sub
