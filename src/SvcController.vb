@@ -71,8 +71,9 @@ Public Class SvcController
 
     Public Shared Function serviceRunning(ByVal sServiceName As String, Optional ByVal sMachineName As String = "")
         If Not serviceInstalled(sServiceName, sMachineName) Then Return False
-        Dim sCtrl As New ServiceController(sServiceName)
-        Return sCtrl.Status.Equals(ServiceControllerStatus.Running)
+        Using sCtrl As New ServiceController(sServiceName, IIf(sMachineName = "", ".", sMachineName))
+            Return sCtrl.Status.Equals(ServiceControllerStatus.Running)
+        End Using
     End Function
 
     Public Function getServiceName()

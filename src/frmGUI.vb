@@ -34,6 +34,8 @@ Public Class frmGUI
                     Case Else
                         sMsg &= sCode & vbCrLf & ex.ToString
                 End Select
+            Else
+                sMsg &= eW.Status.ToString & vbCrLf & ex.ToString
             End If
         Else
             sMsg &= ex.Source & "(" & ex.GetType.FullName & "): " & ex.Message & vbCrLf & ex.StackTrace
@@ -51,9 +53,9 @@ Public Class frmGUI
         Try
             Dim path = System.Reflection.Assembly.GetExecutingAssembly().Location
             If EventLog.SourceExists("zalsaNex") Then EventLog.DeleteEventSource("zalsaNex")
-            SvcController.installService(path)
+            Dim bInstalled As Boolean = SvcController.installService(path)
             updateStartStopButton()
-            MsgBox("Service installed successfully!")
+            MsgBox(IIf(bInstalled, "Service installed successfully!", "Service installation failed!"))
         Catch ex As Exception
             _handleError(ex)
         End Try
@@ -66,9 +68,9 @@ Public Class frmGUI
         Try
             Dim path = System.Reflection.Assembly.GetExecutingAssembly().Location
             If EventLog.SourceExists("zalsaNex") Then EventLog.DeleteEventSource("zalsaNex")
-            SvcController.uninstallService(path)
+            Dim bUninstalled As Boolean = SvcController.uninstallService(path)
             updateStartStopButton()
-            MsgBox("Service uninstalled successfully!")
+            MsgBox(IIf(bUninstalled, "Service uninstalled successfully!", "Service removal failed!"))
         Catch ex As Exception
             _handleError(ex)
         End Try
@@ -162,7 +164,7 @@ Public Class frmGUI
             Return webClient.DownloadString(sGetRequest)
         Catch ex As Exception
             _handleError(ex)
-            Return False
+            Return ""
         End Try
     End Function
 

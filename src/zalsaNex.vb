@@ -163,11 +163,11 @@ Public Class zalsaNex
                 pass = ini.LoadString(SvcName, "pass", "")
                 ' decrypt pass
                 pass = IIf(pass = "", "", TextCrypters.AESCrypter.AES_Decrypt(pass))
-                frmGUI.updateIP(server, url, host, user, pass)
+                If Not frmGUI.updateIP(server, url, host, user, pass) Then Return
             End With
 
-            ' If the update call throws, sLastIP and the stored lastip stay unchanged, so the next
-            ' tick retries.
+            ' If the update fails, sLastIP and the stored lastip stay unchanged, so the next tick
+            ' retries.
             sLastIP = ip
 
             With "Service"

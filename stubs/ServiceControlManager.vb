@@ -9,11 +9,17 @@ Imports System.Reflection
 
 Namespace Global.System.ServiceProcess
     Public Class ServiceController
+        Inherits ComponentModel.Component
         Friend Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "ServiceControlManager")
         Private _ServiceName As String
 
         Public Sub New(ByVal name As String)
             _ServiceName = name
+        End Sub
+
+        Public Sub New(ByVal name As String, ByVal machineName As String)
+            Me.New(name)
+            localOnly(machineName)
         End Sub
 
         Public ReadOnly Property ServiceName As String
@@ -27,13 +33,17 @@ Namespace Global.System.ServiceProcess
             Return Directory.GetFiles(Folder, "*.service").Select(Function(f) New ServiceController(Path.GetFileNameWithoutExtension(f))).ToArray
         End Function
 
-        ' only this machine's manager is here
         Public Shared Function GetServices(ByVal machineName As String) As ServiceController()
+            localOnly(machineName)
+            Return GetServices()
+        End Function
+
+        ' only this machine's manager is here
+        Private Shared Sub localOnly(ByVal machineName As String)
             If machineName <> "." AndAlso Not String.Equals(machineName, Environment.MachineName, StringComparison.OrdinalIgnoreCase) Then
                 Throw New InvalidOperationException("Cannot open Service Control Manager on computer '" & machineName & "'.")
             End If
-            Return GetServices()
-        End Function
+        End Sub
 
         ' Running while the process that mono-service wrote into the lock file lives and catches
         ' SIGTERM (bit 15 of SigCgt), which mono-service sets up once OnStart has returned: as the

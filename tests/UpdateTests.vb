@@ -51,22 +51,32 @@ Public Class UpdateTests
     <Fact>
     Public Sub UpdateHostSendsTheUpdateAndFailsWithoutAHost()
         Assert.True(frmGUI.updateIP("ddns.example", "/zalsanex/zalsanex.php", "home.example.org", "alice", "s3cret"))
+        ' the server's output arrives apart from its answer
+        waitFor(Function() printedFor("home.example.org").Any)
         Assert.Equal({"host home.example.org: (none) -> 127.0.0.1"}, printedFor("home.example.org"))
         Assert.False(frmGUI.updateIP("ddns.example", "/zalsanex/zalsanex.php", "", "alice", "s3cret"))
     End Sub
 
     <Fact>
-    Public Sub TimerSendsAnUpdateOnlyWhenTheAddressChanges()
+    Public Sub TimerSendsAnUpdateOnlyWhenTheAddressChangesAndRetriesAFailedOne()
         File.Delete(SettingsTests.SettingsFile)
         Dim ini As New IniFile("")
         ini.SaveString("zalsaNex", "server", "ddns.example")
-        ini.SaveString("zalsaNex", "host", "svc.example.org")
+        ini.SaveString("zalsaNex", "host", "")
         ini.SaveString("zalsaNex", "user", "alice")
         ini.SaveString("zalsaNex", "pass", TextCrypters.AESCrypter.AES_Encrypt("s3cret"))
 
         Dim service As New Global.zalsaNex.zalsaNex
         Try
             service.Timer1.Interval = 1000
+            ' the server refuses an update without a host, so the address is not stored as sent
+            Thread.Sleep(2500)
+            service.Timer1.Enabled = False
+            Thread.Sleep(1000)
+            Assert.Equal("", ini.LoadString("Service", "lastip", ""))
+
+            ini.SaveString("zalsaNex", "host", "svc.example.org")
+            service.Timer1.Enabled = True
             waitFor(Function() ini.LoadString("Service", "lastip", "") = "127.0.0.1")
             Assert.Equal({"host svc.example.org: (none) -> 127.0.0.1"}, printedFor("svc.example.org"))
 

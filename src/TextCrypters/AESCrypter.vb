@@ -17,7 +17,7 @@ Public Class AESCrypter
             aes.Key = hash
             aes.Mode = CipherMode.ECB
             Dim DESEncrypter As ICryptoTransform = aes.CreateEncryptor
-            Dim Buffer As Byte() = ASCIIEncoding.ASCII.GetBytes(input)
+            Dim Buffer As Byte() = UTF8Encoding.UTF8.GetBytes(input)
             encrypted = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
             Return encrypted
         Catch ex As Exception
@@ -38,7 +38,7 @@ Public Class AESCrypter
             aes.Mode = CipherMode.ECB
             Dim DESDecrypter As ICryptoTransform = aes.CreateDecryptor
             Dim Buffer As Byte() = System.Convert.FromBase64String(input)
-            decrypted = ASCIIEncoding.ASCII.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            decrypted = UTF8Encoding.UTF8.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
             Return decrypted
         Catch ex As Exception
             Return Nothing
