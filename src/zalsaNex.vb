@@ -155,24 +155,20 @@ Public Class zalsaNex
             Dim ini As New IniFile("")
             Dim pass As String
             Dim host As String
-            With SvcName
-                Dim server = ini.LoadString(SvcName, "server", "dns-update.example")
-                Dim url = ini.LoadString(SvcName, "url", "/zalsanex/zalsanex.php")
-                host = ini.LoadString(SvcName, "host", "unknown.example.org")
-                Dim user = ini.LoadString(SvcName, "user", "unknown")
-                pass = ini.LoadString(SvcName, "pass", "")
-                ' decrypt pass
-                pass = IIf(pass = "", "", TextCrypters.AESCrypter.AES_Decrypt(pass))
-                If Not frmGUI.updateIP(server, url, host, user, pass) Then Return
-            End With
+            Dim server = ini.LoadString(SvcName, "server", "dns-update.example")
+            Dim url = ini.LoadString(SvcName, "url", "/zalsanex/zalsanex.php")
+            host = ini.LoadString(SvcName, "host", "unknown.example.org")
+            Dim user = ini.LoadString(SvcName, "user", "unknown")
+            pass = ini.LoadString(SvcName, "pass", "")
+            ' decrypt pass
+            pass = IIf(pass = "", "", TextCrypters.AESCrypter.AES_Decrypt(pass))
+            If Not frmGUI.updateIP(server, url, host, user, pass) Then Return
 
             ' If the update fails, sLastIP and the stored lastip stay unchanged, so the next tick
             ' retries.
             sLastIP = ip
 
-            With "Service"
-                ini.SaveString(.ToString, "lastip", ip)
-            End With
+            ini.SaveString("Service", "lastip", ip)
             DEBUG.write("IP updated: " & ip)
 
             ' An empty log name puts a new source in the Application log. Creating a source needs
