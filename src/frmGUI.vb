@@ -200,6 +200,6 @@ Public Class frmGUI
     End Sub
 
     Private Sub lblMyIP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblMyIP.Click
-        lblMyIP.Text = getMyIP() & " " & " "
+        lblMyIP.Text = getMyIP() & "  "
     End Sub
 End Class
