@@ -8,7 +8,6 @@ Public Class AESCrypter
     Public Shared Function AES_Encrypt(ByVal input As String) As String
         Dim aes As New RijndaelManaged
         Dim md5 As New MD5CryptoServiceProvider
-        Dim encrypted As String = ""
         Try
             Dim hash(31) As Byte
             Dim temp As Byte() = md5.ComputeHash(ASCIIEncoding.ASCII.GetBytes(pass))
@@ -16,10 +15,9 @@ Public Class AESCrypter
             System.Array.Copy(temp, 0, hash, 15, 16)
             aes.Key = hash
             aes.Mode = CipherMode.ECB
-            Dim DESEncrypter As ICryptoTransform = aes.CreateEncryptor
+            Dim encryptor As ICryptoTransform = aes.CreateEncryptor
             Dim Buffer As Byte() = UTF8Encoding.UTF8.GetBytes(input)
-            encrypted = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
-            Return encrypted
+            Return Convert.ToBase64String(encryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch ex As Exception
             Return Nothing
         End Try
@@ -28,7 +26,6 @@ Public Class AESCrypter
     Public Shared Function AES_Decrypt(ByVal input As String) As String
         Dim aes As New RijndaelManaged
         Dim md5 As New MD5CryptoServiceProvider
-        Dim decrypted As String = ""
         Try
             Dim hash(31) As Byte
             Dim temp As Byte() = md5.ComputeHash(ASCIIEncoding.ASCII.GetBytes(pass))
@@ -36,10 +33,9 @@ Public Class AESCrypter
             System.Array.Copy(temp, 0, hash, 15, 16)
             aes.Key = hash
             aes.Mode = CipherMode.ECB
-            Dim DESDecrypter As ICryptoTransform = aes.CreateDecryptor
+            Dim decryptor As ICryptoTransform = aes.CreateDecryptor
             Dim Buffer As Byte() = System.Convert.FromBase64String(input)
-            decrypted = UTF8Encoding.UTF8.GetString(DESDecrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
-            Return decrypted
+            Return UTF8Encoding.UTF8.GetString(decryptor.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch ex As Exception
             Return Nothing
         End Try
